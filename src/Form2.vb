@@ -456,6 +456,10 @@ Public Class Form2
         Tel3Box.Text = ""
         Tel4Box.Text = ""
         Tel5Box.Text = ""
+        Tel6Box.Text = ""
+        Tel7Box.Text = ""
+        Tel8Box.Text = ""
+        Tel9Box.Text = ""
         Tel0Box.Text = ""
         BRBox.Focus()
     End Sub
