@@ -54,13 +54,16 @@ Public Class Session
 
     Private Sub Serve(ByVal client As Socket, ByVal Reply As String)
         Dim MyBuffer(1023) As Byte
-        Dim n As Integer = client.Receive(MyBuffer)
-        Do While n > 0
-            Dim s As String = Text.Encoding.ASCII.GetString(MyBuffer, 0, n)
-            SyncLock Received : Received.Add(s) : End SyncLock
-            If Reply IsNot Nothing And s.Contains("TS") Then client.Send(Text.Encoding.ASCII.GetBytes(Reply & vbCrLf))
-            n = client.Receive(MyBuffer)
-        Loop
+        Try
+            Dim n As Integer = client.Receive(MyBuffer)
+            Do While n > 0
+                Dim s As String = Text.Encoding.ASCII.GetString(MyBuffer, 0, n)
+                SyncLock Received : Received.Add(s) : End SyncLock
+                If Reply IsNot Nothing And s.Contains("TS") Then client.Send(Text.Encoding.ASCII.GetBytes(Reply & vbCrLf))
+                n = client.Receive(MyBuffer)
+            Loop
+        Catch ex As SocketException
+        End Try
     End Sub
 
     ''' <summary>All that the unit received: the stand-in's lines, or the fake's raw text.</summary>

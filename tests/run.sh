@@ -10,7 +10,7 @@ pgrep -x openbox >/dev/null || (openbox >/dev/null 2>&1 &)
 export LC_ALL=C.UTF-8
 rm -f tests/bin/results.xml
 # The test process ends itself hard, so the results file tells how the run went.
-LD_PRELOAD=$PWD/stubs/ttyshim.so mono ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe \
+LD_PRELOAD=$PWD/stubs/ttyshim.so mono "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe \
   tests/bin/Debug/net48/TALRIRA.Tests.dll -noappdomain -xml tests/bin/results.xml "$@" || true
 count() { grep -o "<assembly [^>]* $1=\"[0-9]*\"" tests/bin/results.xml | grep -o "$1=\"[0-9]*\"" | tr -dc 0-9; }
 [ -f tests/bin/results.xml ] || { echo "0 passed, 1 failed"; exit 1; }

@@ -51,8 +51,13 @@ Module Unit
         client.Close()
     End Sub
 
+    ''' <summary>
+    ''' Answers after a short pause, as the unit and its modem take some time: Form2 arms its
+    ''' watchdog only after each request is sent.
+    ''' </summary>
     Sub Answer(ByVal client As Socket, ByVal MyLine As String)
         Console.WriteLine(MyLine)
+        Threading.Thread.Sleep(100)
         Dim cmd As String = MyLine.Replace("<MyCommand>", "").Trim()
         Dim MyReply As String = Nothing
         SyncLock MySettings
