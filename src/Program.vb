@@ -20,6 +20,7 @@ Module Program
                         MyCom.SendMessage(args(3) & vbCr)
                         Do Until MyCom.MySerialPort.ReadLine().StartsWith("CONNECT")
                         Loop
+                        MyCom.MySerialPort.ReadTimeout = SerialPort.InfiniteTimeout
                     End If
                     MyForm.Tag = MyCom
                 Case 3
