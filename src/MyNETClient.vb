@@ -22,7 +22,6 @@ Public Class MyNETClient
     Public Sub NetClose()
         MyClosing = True
         If MySocket IsNot Nothing Then
-            MySocket.Shutdown(SocketShutdown.Both)
             MySocket.Close()
         End If
     End Sub

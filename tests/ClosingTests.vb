@@ -12,14 +12,19 @@ Public Class ClosingTests
         Assert.True(p.WaitForExit(10000))
     End Sub
 
+    ''' <summary>The unit takes the first request, then resets the connection as a dropped link does.</summary>
     <Fact>
     Public Sub LostSocketReportsConnectionError()
-        Dim u As New Session()
-        Dim p As Process = Session.Child(u.Link(3))
-        Session.WaitFor(Function() u.Received.Contains("<MyCommand>TS"))
-        u.Unit.Kill()
+        Dim MyListener As New TcpListener(IPAddress.Loopback, 0)
+        MyListener.Start()
+        Dim p As Process = Session.Child({"3", "127.0.0.1", CType(MyListener.LocalEndpoint, IPEndPoint).Port.ToString()})
+        Dim Unit As Socket = MyListener.AcceptSocket()
+        Unit.Receive(New Byte(1023) {})
+        Unit.LingerState = New LingerOption(True, 0)
+        Unit.Close()
         Assert.Contains("Connection Error", Session.Box())
         Assert.True(p.WaitForExit(10000))
+        Assert.Equal(0, p.ExitCode)
     End Sub
 
     <Theory, InlineData(1, "+++|ATH"), InlineData(2, "AT+CIPSHUT")>
