@@ -62,8 +62,12 @@ Public Class Form2
     ''' <summary>
     ''' Restarting both timers re-arms the 15 s no-answer watchdog and pushes the next 20 s status
     ''' poll back, so a poll does not follow straight after a command still awaiting its reply.
+    ''' With no link (ConType 4 or more) nothing was sent, so both stay off.
     ''' </summary>
     Public Sub RestartTimer()
+        If ConType > 3 Then
+            Return
+        End If
         F2Timer.Stop()
         TSTimer.Stop()
         F2Timer.Start()

@@ -1,4 +1,4 @@
-''' <summary>The jobs of a session with no link (type 4): New, Save, Open and Write's input checks.</summary>
+''' <summary>The jobs of a session with no link (type 4): New, Save, Open, Reset and Write's input checks.</summary>
 Public Class NoLinkTests
     Public Const Line As String = "APN=web,PT=6000,BR=9600,CF=1,CP=3,ID=777,TL0=,TL1=,TL2=,TL3=,TL4=,TL5=555555555,TL6=666666666,TL7=,TL8=,TL9=999999999,"
 
@@ -56,6 +56,17 @@ Public Class NoLinkTests
         Session.Click(f, "OpenToolStripButton")
         Session.Dialog("Open", FileName)
         Assert.Contains("Cannot read file from disk. Original error: ", Session.Box())
+    End Sub
+
+    ''' <summary>With no link Reset sends nothing, so no answer is awaited and the window stays open.</summary>
+    <Fact>
+    Public Sub ResetWithNoLinkAwaitsNoAnswer()
+        Dim p As Process = Session.Child({"4"})
+        ' The buttons lie right of the form's first size, so the window is widened first.
+        Session.X("wmctrl", "-r Form2 -e 0,0,0,640,480")
+        Session.X("xdotool", "search --onlyvisible --name ^Reset$ mousemove --window %1 10 10 click 1")
+        Assert.Throws(Of TimeoutException)(Function() Session.Box(17))
+        p.Kill()
     End Sub
 
     <Fact>
