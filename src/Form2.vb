@@ -888,7 +888,10 @@ Public Class Form2
             RestartTimer()
         Catch ex As Exception
             If MessageBox.Show(ex.ToString, "Com Port Error") = DialogResult.OK Then
-                MyCom.PortClose()
+                ' A socket link has no MyCom; closing the form closes the socket.
+                If MyCom IsNot Nothing Then
+                    MyCom.PortClose()
+                End If
                 Me.Close()
             End If
         End Try
