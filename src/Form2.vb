@@ -426,6 +426,13 @@ Public Class Form2
         Dim myStream As System.IO.Stream
         Dim saveFileDialog1 As New SaveFileDialog()
         MyFN = System.Environment.GetFolderPath(Environment.SpecialFolder.Personal)
+        ' CreateMsg needs a baud rate, so nothing is saved without one.
+        If BRBox.SelectedIndex < 0 Then
+            If MessageBox.Show("Baud rate must be chosen") = DialogResult.OK Then
+                BRBox.Focus()
+            End If
+            Return
+        End If
 
         saveFileDialog1.Filter = "Set files (*.set)|*.set|Text files (*.txt)|*.txt|All files|*.*"
         saveFileDialog1.FilterIndex = 1

@@ -36,6 +36,8 @@ Public Class NoLinkTests
     Public Sub SaveWritesTheLineThatOpenReadsBack()
         Dim f As Form2 = Session.Open({"4"})
         Dim FileName As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".set")
+        Session.Click(f, "SaveToolStripButton")
+        Assert.Contains("Baud rate must be chosen", Session.Box())
         Fill(f)
         Dim Filled As String = Boxes(f)
         Session.Click(f, "SaveToolStripButton")
