@@ -436,6 +436,7 @@ Public Class Form2
 
         saveFileDialog1.Filter = "Set files (*.set)|*.set|Text files (*.txt)|*.txt|All files|*.*"
         saveFileDialog1.FilterIndex = 1
+        saveFileDialog1.InitialDirectory = MyFN
         saveFileDialog1.RestoreDirectory = True
 
         ' Writes one line in the same key=value form that Open reads back.
