@@ -292,7 +292,7 @@ Public Class Form2
     ''' <summary>
     ''' An APN over 24 characters only warns; CheckAll is not run, so Write keeps its last state.
     ''' </summary>
-    Private Sub TextBox1_TextChanged(sender As System.Object, e As System.EventArgs) Handles APNBox.TextChanged
+    Private Sub APNBox_TextChanged(sender As System.Object, e As System.EventArgs) Handles APNBox.TextChanged
         If Len(APNBox.Text) > 24 Then
             If MessageBox.Show("Length of APN exceeds 24 symbols") = DialogResult.OK Then
                 APNBox.Focus()
@@ -330,7 +330,7 @@ Public Class Form2
             ToolStripWriteButton.BackColor = Color.Gray
         End If
     End Sub
-    Private Sub ToolStripButton1_Click(sender As System.Object, e As System.EventArgs) Handles ToolStripReadButton.Click
+    Private Sub ToolStripReadButton_Click(sender As System.Object, e As System.EventArgs) Handles ToolStripReadButton.Click
         ' MsgBox here is the reply TextBox, which hides the Visual Basic MsgBox function inside
         ' this class.
         MsgBox.Text = ""
