@@ -13,7 +13,7 @@ Public Class Form2
     Dim ConType As UShort
     Dim MyTCPMsg As String
     Dim MyMSMsg As String
-    Dim ey As String = ""
+    Dim CloseReason As String = ""
     Dim MyFlag As Boolean = False
     Dim MyPrgFlag As Boolean = False
     Dim client As System.Net.Sockets.Socket
@@ -107,7 +107,7 @@ Public Class Form2
                 End Select
                 F2Timer.Start()
             Catch ex As Exception
-                ey = "Com Port Error"
+                CloseReason = "Com Port Error"
                 Invoke(New EventHandler(AddressOf CloseSesion))
             End Try
         ElseIf ConType = 3 Then
@@ -125,7 +125,7 @@ Public Class Form2
                 MyNet.SendReceive(client, "<MyCommand>" + ("TS" + (vbCrLf)))
                 F2Timer.Start()
             Catch ex As Exception
-                ey = "Com Port Error"
+                CloseReason = "Com Port Error"
                 Invoke(New EventHandler(AddressOf CloseSesion))
             End Try
         Else
@@ -151,7 +151,7 @@ Public Class Form2
     Private Sub Form2_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         F2Timer.Stop()
         TSTimer.Stop()
-        ey = "Closing"
+        CloseReason = "Closing"
         Invoke(New EventHandler(AddressOf CloseSesion))
 
     End Sub
@@ -263,13 +263,13 @@ Public Class Form2
                 MyCom.SendMessage(MyTCPMsg)
                 RestartTimer()
             Catch ex As Exception
-                ey = "Com Port Error"
+                CloseReason = "Com Port Error"
                 Invoke(New EventHandler(AddressOf CloseSesion))
 
             End Try
             MyCom.TCPFlag = False
         ElseIf value = 0 Then
-            ey = "Connection Error"
+            CloseReason = "Connection Error"
             Invoke(New EventHandler(AddressOf CloseSesion))
         End If
 
@@ -350,7 +350,7 @@ Public Class Form2
             MSListBox.Items.Clear()
             RestartTimer()
         Catch ex As Exception
-            ey = "Com Port Error"
+            CloseReason = "Com Port Error"
             Invoke(New EventHandler(AddressOf CloseSesion))
         End Try
     End Sub
@@ -388,7 +388,7 @@ Public Class Form2
             MyPrgFlag = True
             RestartTimer()
         Catch ex As Exception
-            ey = "Com Port Error"
+            CloseReason = "Com Port Error"
             Invoke(New EventHandler(AddressOf CloseSesion))
         End Try
     End Sub
@@ -855,7 +855,7 @@ Public Class Form2
             ' Each request arms the 15 s watchdog.
             F2Timer.Start()
         Catch ex As Exception
-            ey = "Com Port Error"
+            CloseReason = "Com Port Error"
             Invoke(New EventHandler(AddressOf CloseSesion))
         End Try
     End Sub
@@ -870,12 +870,12 @@ Public Class Form2
                 MyCom.SendMessage(Chr(10) & (vbCrLf))
                 MyFlag = True
             Catch ex As Exception
-                ey = "Com Port Error"
+                CloseReason = "Com Port Error"
 
                 Invoke(New EventHandler(AddressOf CloseSesion))
             End Try
         Else
-            ey = "No Answer"
+            CloseReason = "No Answer"
             MyFlag = False
             Invoke(New EventHandler(AddressOf CloseSesion))
         End If
@@ -1162,7 +1162,7 @@ Public Class Form2
             RestartTimer()
 
         Catch ex As Exception
-            ey = "Com Port Error"
+            CloseReason = "Com Port Error"
             Invoke(New EventHandler(AddressOf CloseSesion))
         End Try
     End Sub
@@ -1181,12 +1181,12 @@ Public Class Form2
                     MyNet.SendReceive(client, "<MyCommand>" + ("UPDATE" + (vbCrLf)))
             End Select
         Catch ex As Exception
-            ey = "Connection Closed"
+            CloseReason = "Connection Closed"
             Invoke(New EventHandler(AddressOf CloseSesion))
         End Try
     End Sub
     ''' <summary>
-    ''' Shows the reason held in ey, then hangs up the link before closing. For a modem link
+    ''' Shows CloseReason, then hangs up the link before closing. For a modem link
     ''' (ConType 1), "+++" is the Hayes escape, and the 1 s pause gives the modem its guard time
     ''' before ATH. ConType 2 closes the data connection with AT+CIPSHUT. End at the bottom stops
     ''' the whole application, so nothing after a call to CloseSesion runs.
@@ -1194,7 +1194,7 @@ Public Class Form2
     Private Sub CloseSesion()
         F2Timer.Stop()
         TSTimer.Stop()
-        If MessageBox.Show(ey) = DialogResult.OK Then
+        If MessageBox.Show(CloseReason) = DialogResult.OK Then
             Try
                 Select Case ConType
                     Case 1
