@@ -442,12 +442,9 @@ Public Class Form2
         ' Writes one line in the same key=value form that Open reads back.
         If saveFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             myStream = saveFileDialog1.OpenFile()
-            Dim ST As String = myStream.ToString
             If (myStream IsNot Nothing) Then
                 Using MyWrite As System.IO.StreamWriter = New System.IO.StreamWriter(myStream)
-                    Dim MyCreateData = CreateMsg()
-
-                    MyWrite.WriteLine(MyCreateData)
+                    MyWrite.WriteLine(CreateMsg())
                     MyWrite.Close()
                 End Using
                 myStream.Close()
@@ -791,10 +788,8 @@ Public Class Form2
     ''' </summary>
     Private Sub DoTS()
         If SET_DT = True Then
-            Dim MyNW As String
             MyTime = String.Format("{0:yyyy} {0:MM} {0:dd},{0:HH}:{0:mm}", Date.Now)
-            MyNW = MyTime.Replace(",", " ")
-            ULabel.Text = MyNW & "| " & String.Format("{0:N2}V | GSM", (MyU / 100))
+            ULabel.Text = MyTime.Replace(",", " ") & "| " & String.Format("{0:N2}V | GSM", (MyU / 100))
         Else
             ULabel.Text = "20" & MyDate.Replace(",", " ") & "| " & String.Format("{0:N2}V | GSM", (MyU / 100))
         End If
@@ -867,7 +862,7 @@ Public Class Form2
     Private Sub F2Timer_Tick(sender As Object, e As System.EventArgs) Handles F2Timer.Elapsed
         If ConType = 0 And MyFlag = False Then
             Try
-                MyCom.SendMessage(Chr(10) & (vbCrLf))
+                MyCom.SendMessage(vbLf & (vbCrLf))
                 MyFlag = True
             Catch ex As Exception
                 CloseReason = "Com Port Error"
@@ -954,7 +949,6 @@ Public Class Form2
     ''' ignore the high part.
     ''' </summary>
     Private Function MyEvent(ByVal code As UShort) As String
-        Dim MyAnswer As String = ""
         Dim MyC As Integer = code And &HFFF
         If MyC = &HFFF Then
             Return "False"
