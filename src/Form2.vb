@@ -589,7 +589,7 @@ Public Class Form2
                 tmp1 = InStr(tmp, InMsg, ",")
                 MyIP = Mid(InMsg, tmp, tmp1 - tmp)
             End If
-            'TP
+            'PT
             tmp = InStr(1, InMsg, "PT=")
             If tmp > 0 Then
                 tmp = tmp + 3

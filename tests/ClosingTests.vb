@@ -1,5 +1,5 @@
 ''' <summary>
-''' The jobs that end the session. CloseSesion ends the whole program, so each runs the program from
+''' The ways a session ends. CloseSesion ends the whole program, so each runs the program from
 ''' its start as a child process and presses the box's OK.
 ''' </summary>
 Public Class ClosingTests

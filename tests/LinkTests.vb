@@ -1,4 +1,4 @@
-''' <summary>The jobs that talk to the unit stand-in, each through the link type the start opens.</summary>
+''' <summary>Tests that talk to the unit stand-in, each through the link type the start opens.</summary>
 Public Class LinkTests
     Shared Function Status(ByVal f As Form2) As String
         Return Session.UI(f, Function() Session.Item(f, "ULabel").Text)

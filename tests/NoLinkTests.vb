@@ -1,4 +1,4 @@
-''' <summary>The jobs of a session with no link (type 4): New, Save, Open, Reset and Write's input checks.</summary>
+''' <summary>A session with no link (type 4): New, Save, Open, Reset and Write's input checks.</summary>
 Public Class NoLinkTests
     Public Const Line As String = "APN=web,PT=6000,BR=9600,CF=1,CP=3,ID=777,TL0=,TL1=,TL2=,TL3=,TL4=,TL5=555555555,TL6=666666666,TL7=,TL8=,TL9=999999999,"
 
